@@ -59,7 +59,7 @@ Module File_IO
     End Sub
 
     Public Function WriteNewFile(ByVal defTime As String, ByVal defFName As String) As Boolean
-        Dim file As FileStream = New FileStream(fname, FileMode.OpenOrCreate, FileAccess.Write)
+        Dim file As FileStream = New FileStream(fname, FileMode.Create, FileAccess.Write)
         Dim writ As StreamWriter = New StreamWriter(file)
         WriteNewFile = False
         Try
