@@ -93,8 +93,7 @@ int WD_GetDllVersion(int *pDllVersion)
 
 int WD_GetErrorInfoMsg(unsigned char *ErrorMsg, unsigned char *InfoMsg)
 {
-    const char *name = last_error == -1 ? "WD_OTHER_ERROR" : status_names[last_error];
-    snprintf((char *)ErrorMsg, INFO_ERR_BUFF_MAXSIZE, "%s (%d)", name, last_error);
+    snprintf((char *)ErrorMsg, INFO_ERR_BUFF_MAXSIZE, "%s (%d)", status_names[last_error], last_error);
     snprintf((char *)InfoMsg, INFO_ERR_BUFF_MAXSIZE, "MIDETRADog-Int stand-in: one simulated board");
     return WD_OK;
 }
