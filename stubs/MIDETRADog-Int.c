@@ -54,13 +54,19 @@ static int done(int status)
     return status;
 }
 
+/* The watchdog is armed while enabled with a nonzero time. */
+static int armed(void)
+{
+    return wd_enabled && wd_time;
+}
+
 /* The handle check of every call that takes one; it also counts a watchdog reset for a span
  * longer than the watchdog time without a tickle, and starts the span again. */
 static int check(int h)
 {
     if (!opened) return WD_DEVICE_NOT_OPENED;
     if (h != handle) return WD_INVALID_HANDLE;
-    if (wd_enabled && wd_time && now() - span_start > wd_time) {
+    if (armed() && now() - span_start > wd_time) {
         reset_count++;
         span_start = now();
     }
@@ -101,7 +107,7 @@ int WD_GetErrorInfoMsg(unsigned char *ErrorMsg, unsigned char *InfoMsg)
 int WD_GetDeviceInfo(int wdHandle, int *pStat, int *pDipSw, int *pVer, int *pTick, int *pDiag)
 {
     CHECK(wdHandle);
-    *pStat = (wd_enabled && wd_time ? 1 : 0) | (eth_on ? 32 : 0) | (ip_set_done ? 64 : 0);
+    *pStat = armed() | (eth_on ? 32 : 0) | (ip_set_done ? 64 : 0);
     *pDipSw = dip_sw;
     *pVer = version;
     *pTick = tick_count;
