@@ -38,10 +38,9 @@ Module File_IO
         End If
 
         Dim tmptime As Integer = -1
-        Dim tst As Object = filetime
         ' IsNumeric guards the implicit String to Integer conversion below, so a non-numeric
         ' interval line becomes -1 instead of throwing.
-        If IsNumeric(tst) Then
+        If IsNumeric(filetime) Then
 
             tmptime = filetime
             ' The accepted interval is 2 to 50 inclusive. Anything outside is marked -1.
