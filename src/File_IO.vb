@@ -3,7 +3,7 @@ Module File_IO
     Dim fname As String = "WD_Tickle.wdc"
 
     Public Sub OpenCreateFile(ByRef rettime As Integer, ByRef retfname As String)
-        Dim newFile As Boolean = False
+        Dim fileRead As Boolean = False
         Dim st As String = Nothing
         Dim filetime As String = Nothing
         Dim filefname As String = Nothing
@@ -18,15 +18,15 @@ Module File_IO
                 filetime = tr1.ReadLine
                 filefname = tr1.ReadLine
 
-                newFile = True
+                fileRead = True
             Catch ex As Exception
-                newFile = False
+                fileRead = False
             End Try
             tr1.Close()
 
         End If
 
-        If (newFile = False) Then
+        If (fileRead = False) Then
             WriteNewFile(DefaultTime, DefaultFileName)
             ' Both early exits leave the ByRef arguments unchanged.
             Exit Sub
