@@ -33,7 +33,7 @@ static int wd_enabled = 1, wd_time = 60, nv_wd_time = 60, reset_count;
 static double span_start;
 static int tick_count, temp_offset = 62, pod, nv_pod;
 static const int dip_sw = 13, version = 33, diag = 7;   /* diag: TEMP_OK | NVMEM_OK | ETHER_OK */
-static int dig_in1, dig_edge, edge_mode, nv_edge_mode;
+static int dig_in1, dig_edge;
 static int aux_relay, relay_pulse = 100, buzz_time, nv_buzz_time, pc_reset = 1;
 static int susp_ignore, susp_time;
 static unsigned char usb_code[USB_CODE_LEN], eth_allowed[2] = {255, 255};
@@ -182,10 +182,6 @@ int WD_GetAnalogDigitalIn(int wdHandle, int *pAi, int *pDi, int iFlag)
     if (iFlag == 0) *pAi = 1000;
     if (iFlag == 1) *pDi = dig_in1;
     if (iFlag == 2) { *pDi = dig_edge; dig_edge = 0; }
-    if (iFlag & 128) {
-        edge_mode = 1;
-        if (iFlag & 64) nv_edge_mode = 1;
-    }
     return WD_OK;
 }
 
